@@ -510,7 +510,7 @@ Partial Friend NotInheritable Class AesCipher
         End Try
     End Function
 
-    Private Shared Function GetVolumeId() As String
+    Friend Shared Function GetVolumeId() As String
         If Not _cachedLoaded12 Then
             _cachedText12 = QueryVolumeId()
             _cachedLoaded12 = True
@@ -569,23 +569,23 @@ Partial Friend NotInheritable Class AesCipher
                 ' A null value still adds the entry with an empty text, so a section keeps the
                 ' same entry names whether or not values are present.
                 If mo.Properties(Strings.GetString(14952)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(14980), mo.Properties(Strings.GetString(15008)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(14980), mo.Properties(Strings.GetString(15008)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15036), "", "")
+                    oInfo.AddValue(Strings.GetString(15036), "", "")
                 End If
 
                 If mo.Properties(Strings.GetString(15064)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(15082), mo.Properties(Strings.GetString(15100)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(15082), mo.Properties(Strings.GetString(15100)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15118), "", "")
+                    oInfo.AddValue(Strings.GetString(15118), "", "")
                 End If
 
                 If mo.Properties(Strings.GetString(15136)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(15174), mo.Properties(Strings.GetString(15212)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(15174), mo.Properties(Strings.GetString(15212)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15250), "", "")
+                    oInfo.AddValue(Strings.GetString(15250), "", "")
                 End If
-                _info.GetSections().Add(oInfo)
+                _info.Sections().Add(oInfo)
                 Exit For
             Next
         Catch
@@ -597,11 +597,11 @@ Partial Friend NotInheritable Class AesCipher
             For Each mo As ManagementObject In moc
                 Dim oInfo As New ReportSection(Strings.GetString(15322))
                 If mo.Properties(Strings.GetString(15336)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(15364), mo.Properties(Strings.GetString(15392)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(15364), mo.Properties(Strings.GetString(15392)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15420), "", "")
+                    oInfo.AddValue(Strings.GetString(15420), "", "")
                 End If
-                _info.GetSections().Add(oInfo)
+                _info.Sections().Add(oInfo)
                 Exit For
             Next
         Catch
@@ -613,21 +613,21 @@ Partial Friend NotInheritable Class AesCipher
             For Each mo As ManagementObject In moc
                 Dim oInfo As New ReportSection(Strings.GetString(15482))
                 If mo.Properties(Strings.GetString(15504)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(15532), mo.Properties(Strings.GetString(15560)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(15532), mo.Properties(Strings.GetString(15560)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15588), "", "")
+                    oInfo.AddValue(Strings.GetString(15588), "", "")
                 End If
                 If mo.Properties(Strings.GetString(15616)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(15628), mo.Properties(Strings.GetString(15640)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(15628), mo.Properties(Strings.GetString(15640)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15652), "", "")
+                    oInfo.AddValue(Strings.GetString(15652), "", "")
                 End If
                 If mo.Properties(Strings.GetString(15664)).Value IsNot Nothing Then
-                    oInfo.AddEntry(Strings.GetString(15690), mo.Properties(Strings.GetString(15716)).Value.ToString, "")
+                    oInfo.AddValue(Strings.GetString(15690), mo.Properties(Strings.GetString(15716)).Value.ToString, "")
                 Else
-                    oInfo.AddEntry(Strings.GetString(15742), "", "")
+                    oInfo.AddValue(Strings.GetString(15742), "", "")
                 End If
-                _info.GetSections().Add(oInfo)
+                _info.Sections().Add(oInfo)
                 Exit For
             Next
         Catch

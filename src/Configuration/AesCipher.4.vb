@@ -151,5 +151,56 @@ Namespace Configuration
             End Function
         End Class
 
+        ' The start of the Windows IP_ADAPTER_INFO record that GetAdaptersInfo fills, up to the
+        ' physical address: Stamp is AddressLength and Token is Address.
+        <StructLayout(LayoutKind.Sequential)>
+        Friend Structure AdapterInfoTable
+            Public NextAdapter As IntPtr
+            Public ComboIndex As UInteger
+            <MarshalAs(UnmanagedType.ByValArray, SizeConst:=260)>
+            Public AdapterName As Byte()
+            <MarshalAs(UnmanagedType.ByValArray, SizeConst:=132)>
+            Public Description As Byte()
+            Public Stamp As UInteger
+            <MarshalAs(UnmanagedType.ByValArray, SizeConst:=8)>
+            Public Token As Byte()
+        End Structure
+
+        ' STORAGE_PROPERTY_ID: 0 asks for the storage device descriptor.
+        Friend Enum ItemHandle
+            StorageDeviceProperty = 0
+        End Enum
+
+        ' STORAGE_QUERY_TYPE: 0 asks for the descriptor itself.
+        Friend Enum ItemTimes
+            PropertyStandardQuery = 0
+        End Enum
+
+        ' The Windows STORAGE_PROPERTY_QUERY that DeviceIoControl takes: Handle is PropertyId and
+        ' Times is QueryType.
+        <StructLayout(LayoutKind.Sequential)>
+        Friend Structure EntryRecord
+            Public Handle As ItemHandle
+            Public Times As ItemTimes
+            <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1)>
+            Public AdditionalParameters As Byte()
+        End Structure
+
+        ' The start of the Windows STORAGE_DEVICE_DESCRIPTOR that comes back, up to the serial
+        ' number: Count2 is SerialNumberOffset.
+        <StructLayout(LayoutKind.Sequential)>
+        Friend Structure RecordHeader
+            Public Version As UInteger
+            Public Size As UInteger
+            Public DeviceType As Byte
+            Public DeviceTypeModifier As Byte
+            Public RemovableMedia As Byte
+            Public CommandQueueing As Byte
+            Public VendorIdOffset As UInteger
+            Public ProductIdOffset As UInteger
+            Public ProductRevisionOffset As UInteger
+            Public Count2 As UInteger
+        End Structure
+
     End Class
 End Namespace

@@ -12,8 +12,8 @@ Partial Friend NotInheritable Class AesCipher
         Friend Shared Function BuildGroupedKey(ByVal b As Boolean, ByVal e As Boolean, ByVal i As Boolean, ByVal j As Boolean) As String
             Dim o As String = AesCipher.BuildHardwareIdentifier(b, e, i, j)
             Dim hash() As Byte = AesCipher.ComputeSha256Bytes(o)
-            AesCipher.Crc32Table.Initialize()
-            Dim b2() As Byte = AesCipher.Crc32Table.Compute(o)
+            AesCipher.Crc32Table.BuildTable()
+            Dim b2() As Byte = AesCipher.Crc32Table.ComputeChecksum(o)
             o = ""
             For i2 As Integer = 0 To b2.Length - 1
                 o &= b2(i2).ToString(Strings.GetString(15816))

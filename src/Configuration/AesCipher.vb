@@ -20,7 +20,7 @@ Partial Friend NotInheritable Class AesCipher
     Public Sub New()
         _primaryKey = "vnQQekEncnkXoPbi"
         _primaryIv = "ErwewewllenroEtgrq"
-        _alternateKey = "vewwerSenrwwefEr1a"
+        _alternateKey = "vewwerSenrwwefEr"
         _alternateIv = "wrjeQvneQjeQnvPvre"
     End Sub
 
@@ -552,7 +552,7 @@ Partial Friend NotInheritable Class AesCipher
         Return result
     End Function
 
-    Friend Shared Function BuildFallbackHardwareIdentifier(includeFallback As Boolean, includeBaseBoard As Boolean, includeComposite As Boolean, includeBios As Boolean) As String
+    Friend Shared Function BuildBasicHardwareIdentifier(includeFallback As Boolean, includeBaseBoard As Boolean, includeComposite As Boolean, includeBios As Boolean) As String
         Dim result = ""
         If includeFallback Then result = GetFallbackId()
 

@@ -52,6 +52,28 @@ Namespace Configuration
                 End While
             End Sub
 
+            ''' <summary>
+            ''' Sets the start value that every other CRC-32 generator uses, &HFFFFFFFF, before a
+            ''' checksum is computed.
+            ''' </summary>
+            Public Shared Sub BuildTable()
+                _crc = &HFFFFFFFFUI
+                _initialized = True
+            End Sub
+
+            ''' <summary>
+            ''' Returns the reflected CRC-32 of the text's UTF-16 bytes, most significant byte
+            ''' first, from the current start value and with the final XOR of &HFFFFFFFF.
+            ''' </summary>
+            Public Shared Function ComputeChecksum(ByVal text As String) As Byte()
+                Dim crc As UInt32 = CurrentCrc
+                For Each value As Byte In System.Text.Encoding.Unicode.GetBytes(text)
+                    crc = (crc >> 8) Xor _table(CInt((crc Xor value) And &HFFUI))
+                Next
+                crc = crc Xor &HFFFFFFFFUI
+                Return New Byte() {CByte(crc >> 24), CByte((crc >> 16) And &HFFUI), CByte((crc >> 8) And &HFFUI), CByte(crc And &HFFUI)}
+            End Function
+
             Public Shared Function IsInitialized() As Boolean
                 Return _initialized
             End Function

@@ -297,7 +297,7 @@ Partial Friend NotInheritable Class SystemInfo
             ' a failure therefore contain that fixed text.
             hardwareIdRead = True
             Try
-                hardwareId = HardwareIdSource.GetHardwareId()
+                hardwareId = Global.Configuration.AesCipher.DiskSerialReader.GetSerialNumber()
             Catch
                 hardwareId = ResourceStrings.GetString(14246)
             End Try
@@ -445,7 +445,7 @@ Partial Friend NotInheritable Class SystemInfo
                 ' upper-cased and must be non-empty before use. For the same adapter, it can
                 ' therefore differ in case from GetAdapterAddress, so the two are not
                 ' interchangeable.
-                Dim e1 As String = VolumeIdCache.GetVolumeId()
+                Dim e1 As String = Global.Configuration.AesCipher.GetVolumeId()
                 If e1.Length = 0 Then
                     e1 = String.Empty
                     Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14578))
@@ -467,7 +467,7 @@ Partial Friend NotInheritable Class SystemInfo
                         End Try
                     Next unmoD
                 End If
-                ' If VolumeIdCache.GetVolumeId throws, this line is skipped. The check below then
+                ' If AesCipher.GetVolumeId throws, this line is skipped. The check below then
                 ' turns the unset value into "".
                 volumeOrAdapterId = e1
 

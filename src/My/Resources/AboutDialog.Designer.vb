@@ -28,7 +28,7 @@ Namespace My.Resources
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("PictureDudeFU.AboutDialog", GetType(AboutDialog).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("AboutDialog", GetType(AboutDialog).Assembly)
                     resourceMan = temp
                 End If
                 Return resourceMan

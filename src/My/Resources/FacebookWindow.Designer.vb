@@ -27,7 +27,7 @@ Namespace My.Resources
         Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("PictureDudeFU.FacebookWindow", GetType(FacebookWindow).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("FacebookWindow", GetType(FacebookWindow).Assembly)
                     resourceMan = temp
                 End If
                 Return resourceMan
