@@ -45,6 +45,12 @@ Public Class CipherTests
         Assert.AreEqual(112, encrypted.Length)
         File.WriteAllBytes(encryptedPath, encrypted)
         Assert.AreEqual(original, cipher.ReadFileDecrypted(encryptedPath, False))
+        Dim decrypted As MemoryStream = cipher.DecryptToStream(New MemoryStream(encrypted), False)
+        Dim readBack As Byte() = New Byte(original.Length - 1) {}
+        Assert.AreEqual(original.Length, decrypted.Read(readBack, 0, readBack.Length))
+        Assert.AreEqual(original, readBack)
+        ' A file that was never encrypted must fail, not decrypt to a one-byte array.
+        Assert.Throws(Of CryptographicException)(Sub() cipher.ReadFileDecrypted(plainPath, False))
     End Sub
 
     <Test>
@@ -53,7 +59,9 @@ Public Class CipherTests
         Dim encoded As String = AesCipher.EncryptToBase64("caller's text", key)
         Assert.AreNotEqual("caller's text", Encoding.ASCII.GetString(Convert.FromBase64String(encoded)))
         Assert.AreEqual("caller's text", AesCipher.DecryptFromBase64(encoded, key))
-        Assert.AreNotEqual("caller's text", AesCipher.DecryptFromBase64(encoded, Encoding.ASCII.GetBytes("fedcba9876543210")))
+        Assert.Throws(Of CryptographicException)(Sub() AesCipher.DecryptFromBase64(encoded, Encoding.ASCII.GetBytes("fedcba9876543210")))
+        ' A key of a size AES does not take must fail, not encrypt to a one-byte array.
+        Assert.Catch(Sub() AesCipher.EncryptToBase64("caller's text", New Byte(4) {}))
     End Sub
 
     <Test>

@@ -108,9 +108,7 @@ Partial Friend NotInheritable Class AesCipher
                 System.Windows.Forms.MessageBox.Show("Encryption math at " & stage.ToString() & " encFromFileE failed." & vbLf & ex.ToString())
             Catch
             End Try
-
-            Dim failed As Byte() = New Byte(0) {}
-            Return failed
+            Throw
         End Try
     End Function
 
@@ -141,9 +139,7 @@ Partial Friend NotInheritable Class AesCipher
                 System.Windows.Forms.MessageBox.Show("Encryption math at " & stage.ToString() & " enc failed." & vbLf & ex.ToString())
             Catch
             End Try
-
-            Dim failed As Byte() = New Byte(0) {}
-            Return failed
+            Throw
         End Try
     End Function
 
@@ -188,9 +184,7 @@ Partial Friend NotInheritable Class AesCipher
                 System.Windows.Forms.MessageBox.Show("Encryption math at " & stage.ToString() & " encFromFileE failed." & vbLf & ex.ToString())
             Catch
             End Try
-
-            Dim failed As Byte() = New Byte(0) {}
-            Return failed
+            Throw
         End Try
     End Function
 
@@ -229,9 +223,7 @@ Partial Friend NotInheritable Class AesCipher
                 System.Windows.Forms.MessageBox.Show("Encryption math at " & stage.ToString() & " enc failed." & vbLf & ex.ToString())
             Catch
             End Try
-
-            Dim failed As Byte() = New Byte(0) {}
-            Return failed
+            Throw
         End Try
     End Function
 
@@ -280,10 +272,8 @@ Partial Friend NotInheritable Class AesCipher
             writer.Close()
             Return result
         Catch
+            Throw
         End Try
-
-        Dim failed As Byte() = New Byte(0) {}
-        Return failed
     End Function
 
     Public Function DecryptStreamWithKeyAndIv(source As MemoryStream, key As Byte(), useAlternate As Boolean) As Byte()
@@ -313,10 +303,8 @@ Partial Friend NotInheritable Class AesCipher
             writer.Close()
             Return result
         Catch
+            Throw
         End Try
-
-        Dim failed As Byte() = New Byte(0) {}
-        Return failed
     End Function
 
     Public Function EncryptWithKey(data As Byte(), key As Byte()) As Byte()
@@ -343,10 +331,8 @@ Partial Friend NotInheritable Class AesCipher
             writer.Close()
             Return result
         Catch
+            Throw
         End Try
-
-        Dim failed As Byte() = New Byte(0) {}
-        Return failed
     End Function
 
     Public Function DecryptStreamWithKey(source As MemoryStream, key As Byte()) As Byte()
@@ -373,10 +359,8 @@ Partial Friend NotInheritable Class AesCipher
             writer.Close()
             Return result
         Catch
+            Throw
         End Try
-
-        Dim failed As Byte() = New Byte(0) {}
-        Return failed
     End Function
 
     Public Function DecryptToStream(source As MemoryStream, useAlternate As Boolean) As MemoryStream
@@ -409,7 +393,7 @@ Partial Friend NotInheritable Class AesCipher
             writer.FlushFinalBlock()
             output.Close()
             writer.Close()
-            Return output
+            Return New MemoryStream(output.ToArray())
         Catch
         End Try
 

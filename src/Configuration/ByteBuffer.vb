@@ -48,17 +48,19 @@ Namespace Configuration
                     binaryReader.Close()
                     stream.Close()
                     If flag = False Then
-                        Me._usesLegacyFormat = False
                         Using streamReader As StreamReader = New StreamReader(path)
                             Dim text As String = streamReader.ReadLine()
-                            ' Part 0 is base64 key bytes and part 1 is RSA XML. A line without "|"
-                            ' throws on array(1) after _keyBytes has already been replaced, and
-                            ' the Catch keeps that state.
+                            ' Part 0 is base64 key bytes and part 1 is RSA XML. Both are read before
+                            ' any field changes, so a line without "|", or with bad base64 or XML,
+                            ' throws to the caller and leaves the buffer as it was.
                             Dim array As String() = text.Split("|"c)
-                            Me._keyBytes = Convert.FromBase64String(array(0))
+                            Dim keyBytes As Byte() = Convert.FromBase64String(array(0))
+                            Dim rsaProvider As New CustomRsa()
+                            rsaProvider.FromXmlString(array(1))
+                            Me._usesLegacyFormat = False
+                            Me._keyBytes = keyBytes
                             Me._keyXml = array(1)
-                            Me._rsaProvider = New CustomRsa()
-                            Me.GetRsaProvider().FromXmlString(Me._keyXml)
+                            Me._rsaProvider = rsaProvider
                             ' Stored XML whose length differs from the public-only export is
                             ' replaced by the full export including private parameters.
                             If Me._keyXml.Length <> Me.GetRsaProvider().ToXmlString(False).Length Then
@@ -67,6 +69,7 @@ Namespace Configuration
                         End Using
                     End If
                 Catch
+                    Throw
                 End Try
             End Sub
 
@@ -105,11 +108,15 @@ Namespace Configuration
                             Dim text As String = keyText
                             Dim array As String() = text.Split("|"c)
                             Me._keyBytes = Convert.FromBase64String(array(0))
-                            Me._keyXml = array(1)
-                            Me._rsaProvider = New CustomRsa()
-                            Me.GetRsaProvider().FromXmlString(Me._keyXml)
-                            If Me._keyXml.Length <> Me.GetRsaProvider().ToXmlString(False).Length Then
-                                Me._keyXml = Me.GetRsaProvider().ToXmlString(True)
+                            ' Serialize's fallback gives the key bytes alone, with no "|" and no RSA
+                            ' XML, so the RSA part is then left as it was.
+                            If array.Length > 1 Then
+                                Me._keyXml = array(1)
+                                Me._rsaProvider = New CustomRsa()
+                                Me.GetRsaProvider().FromXmlString(Me._keyXml)
+                                If Me._keyXml.Length <> Me.GetRsaProvider().ToXmlString(False).Length Then
+                                    Me._keyXml = Me.GetRsaProvider().ToXmlString(True)
+                                End If
                             End If
                         End If
                     Catch
@@ -144,7 +151,7 @@ Namespace Configuration
             ''' <summary>
             ''' Exports only the public RSA part, unlike ToString, which writes the stored _keyXml.
             ''' The fallback returns 44 base64 characters for 32 key bytes with no "|", so ParseKey
-            ''' takes its final branch for it.
+            ''' takes its final branch for it and keeps those key bytes.
             ''' </summary>
             Public Function Serialize() As String
                 Try
