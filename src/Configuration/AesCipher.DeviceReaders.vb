@@ -14,9 +14,9 @@ Namespace Configuration
                 Dim devicemac As String = String.Empty
 
                 Try
-                    ' The buffer starts with room for one AdapterInfoTable. When that is too
+                    ' The buffer starts with room for one IpAdapterInfo. When that is too
                     ' small, the call writes the required size back into bufferSize.
-                    Dim bufferSize As Int64 = Marshal.SizeOf(GetType(AdapterInfoTable))
+                    Dim bufferSize As Int64 = Marshal.SizeOf(GetType(IpAdapterInfo))
                     Dim IpAdapterInfoPtr As IntPtr = Marshal.AllocHGlobal(New IntPtr(bufferSize))
 
                     ' Make an initial call to GetAdaptersInfo to get 
@@ -37,18 +37,15 @@ Namespace Configuration
                     ' marshalled; any further adapters are ignored.
                     If getAdapterInfoStatus = 0 Then
 
-                        ' Retrieve a pointer to the unmanaged memory
-                        Dim pArray As IntPtr = IpAdapterInfoPtr
+                        ' marshal the contents of the unmanaged memory pointed to by the IpAdapterInfoPtr pointer,
+                        ' to a managed object of type IpAdapterInfo
+                        Dim adapterInfo As IpAdapterInfo = DirectCast(Marshal.PtrToStructure(IpAdapterInfoPtr, GetType(IpAdapterInfo)), IpAdapterInfo)
 
-                        ' marshal the contents of the unmanaged memory pointed to by the pArray pointer,
-                        ' to a managed object of type AdapterInfoTable
-                        Dim ipAdapterInfo As AdapterInfoTable = DirectCast(Marshal.PtrToStructure(pArray, GetType(AdapterInfoTable)), AdapterInfoTable)
-
-                        ' Stamp is used as the count of bytes to take from Token, each written as
+                        ' AddressLength is the count of bytes to take from Address, each written as
                         ' two lowercase hex digits; for example, six bytes give a 12-character
                         ' string.
-                        For i As Integer = 0 To CInt(ipAdapterInfo.Stamp) - 1
-                            devicemac += ipAdapterInfo.Token(i).ToString("x2")
+                        For i As Integer = 0 To CInt(adapterInfo.AddressLength) - 1
+                            devicemac += adapterInfo.Address(i).ToString("x2")
                         Next
                         Marshal.FreeHGlobal(IpAdapterInfoPtr)
                     Else
@@ -111,25 +108,25 @@ Namespace Configuration
                             handle = CreateFile(Strings.GetString(17512), 0UI, 0, IntPtr.Zero, CreateNew, 0, IntPtr.Zero)
                         End If
                         If handle.ToInt32() <> InvalidHandleValue Then
-                            Dim query As EntryRecord
-                            query = New EntryRecord()
-                            query.Handle = CType(0, ItemHandle)
-                            query.Times = CType(0, ItemTimes)
-                            Dim querySize As UInteger = CUInt(Marshal.SizeOf(GetType(EntryRecord)))
+                            Dim query As StoragePropertyQuery
+                            query = New StoragePropertyQuery()
+                            query.PropertyId = StoragePropertyId.StorageDeviceProperty
+                            query.QueryType = StorageQueryType.PropertyStandardQuery
+                            Dim querySize As UInteger = CUInt(Marshal.SizeOf(GetType(StoragePropertyQuery)))
                             Dim queryPtr As IntPtr = Marshal.AllocHGlobal(CInt(querySize))
                             Marshal.StructureToPtr(query, queryPtr, True)
                             Dim outBuffer As IntPtr = Marshal.AllocHGlobal(1024)
                             Dim bytesReturned As UInteger = 0UI
                             ' The reply is read into a fixed 1024-byte buffer.
                             If DeviceIoControl(handle, IoctlStorageQueryProperty, queryPtr, querySize, outBuffer, 1024UI, bytesReturned, IntPtr.Zero) Then
-                                Dim header As RecordHeader = DirectCast(Marshal.PtrToStructure(outBuffer, GetType(RecordHeader)), RecordHeader)
+                                Dim header As StorageDeviceDescriptor = DirectCast(Marshal.PtrToStructure(outBuffer, GetType(StorageDeviceDescriptor)), StorageDeviceDescriptor)
                                 Dim baseAddress As Long = outBuffer.ToInt64()
                                 Dim serial As String = String.Empty
-                                ' Count2 is used as a byte offset from the start of the reply to a
-                                ' null-terminated ANSI string. Zero means the reply carries no
+                                ' SerialNumberOffset is a byte offset from the start of the reply to
+                                ' a null-terminated ANSI string. Zero means the reply carries no
                                 ' serial.
-                                If header.Count2 <> 0UI Then
-                                    serial = Marshal.PtrToStringAnsi(New IntPtr(baseAddress + header.Count2))
+                                If header.SerialNumberOffset <> 0UI Then
+                                    serial = Marshal.PtrToStringAnsi(New IntPtr(baseAddress + header.SerialNumberOffset))
                                 End If
                                 ' On a hit, both buffers and the handle are released before the
                                 ' early return, because the shared cleanup below is skipped.
@@ -152,44 +149,43 @@ Namespace Configuration
         End Class
 
         ' The start of the Windows IP_ADAPTER_INFO record that GetAdaptersInfo fills, up to the
-        ' physical address: Stamp is AddressLength and Token is Address.
+        ' physical address.
         <StructLayout(LayoutKind.Sequential)>
-        Friend Structure AdapterInfoTable
+        Friend Structure IpAdapterInfo
             Public NextAdapter As IntPtr
             Public ComboIndex As UInteger
             <MarshalAs(UnmanagedType.ByValArray, SizeConst:=260)>
             Public AdapterName As Byte()
             <MarshalAs(UnmanagedType.ByValArray, SizeConst:=132)>
             Public Description As Byte()
-            Public Stamp As UInteger
+            Public AddressLength As UInteger
             <MarshalAs(UnmanagedType.ByValArray, SizeConst:=8)>
-            Public Token As Byte()
+            Public Address As Byte()
         End Structure
 
         ' STORAGE_PROPERTY_ID: 0 asks for the storage device descriptor.
-        Friend Enum ItemHandle
+        Friend Enum StoragePropertyId
             StorageDeviceProperty = 0
         End Enum
 
         ' STORAGE_QUERY_TYPE: 0 asks for the descriptor itself.
-        Friend Enum ItemTimes
+        Friend Enum StorageQueryType
             PropertyStandardQuery = 0
         End Enum
 
-        ' The Windows STORAGE_PROPERTY_QUERY that DeviceIoControl takes: Handle is PropertyId and
-        ' Times is QueryType.
+        ' The Windows STORAGE_PROPERTY_QUERY that DeviceIoControl takes.
         <StructLayout(LayoutKind.Sequential)>
-        Friend Structure EntryRecord
-            Public Handle As ItemHandle
-            Public Times As ItemTimes
+        Friend Structure StoragePropertyQuery
+            Public PropertyId As StoragePropertyId
+            Public QueryType As StorageQueryType
             <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1)>
             Public AdditionalParameters As Byte()
         End Structure
 
         ' The start of the Windows STORAGE_DEVICE_DESCRIPTOR that comes back, up to the serial
-        ' number: Count2 is SerialNumberOffset.
+        ' number.
         <StructLayout(LayoutKind.Sequential)>
-        Friend Structure RecordHeader
+        Friend Structure StorageDeviceDescriptor
             Public Version As UInteger
             Public Size As UInteger
             Public DeviceType As Byte
@@ -199,7 +195,7 @@ Namespace Configuration
             Public VendorIdOffset As UInteger
             Public ProductIdOffset As UInteger
             Public ProductRevisionOffset As UInteger
-            Public Count2 As UInteger
+            Public SerialNumberOffset As UInteger
         End Structure
 
     End Class
