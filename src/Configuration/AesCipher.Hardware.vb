@@ -10,43 +10,43 @@ Partial Friend NotInheritable Class AesCipher
     ''' done, so a lookup that fails or finds nothing is not repeated for the rest of the process.
     ''' </summary>
     Private Shared _cachedDiskDeviceKey As String = ""
-    Private Shared _cachedLoaded01 As Boolean = False
+    Private Shared _diskDeviceKeyLoaded As Boolean = False
     Private Shared _cachedSecondDiskDeviceKey As String = ""
-    Private Shared _cachedLoaded02 As Boolean = False
+    Private Shared _secondDiskDeviceKeyLoaded As Boolean = False
     Private Shared _cachedFallbackId As String = ""
-    Private Shared _cachedLoaded03 As Boolean = False
+    Private Shared _fallbackIdLoaded As Boolean = False
     Private Shared _cachedProcessorId As String = ""
-    Private Shared _cachedLoaded04 As Boolean = False
+    Private Shared _processorIdLoaded As Boolean = False
     Private Shared _cachedBiosSerial As String = ""
     Private Shared _biosSerialLoaded As Boolean = False
     Private Shared _cachedBaseBoardSerial As String = ""
     Private Shared _baseBoardSerialLoaded As Boolean = False
     Private Shared _cachedProductUuid As String = ""
-    Private Shared _cachedLoaded07 As Boolean = False
+    Private Shared _productUuidLoaded As Boolean = False
     Private Shared _cachedCompositeId As String = ""
-    Private Shared _cachedLoaded08 As Boolean = False
+    Private Shared _compositeIdLoaded As Boolean = False
     Private Shared _cachedExtendedId As String = ""
-    Private Shared _cachedLoaded09 As Boolean = False
+    Private Shared _extendedIdLoaded As Boolean = False
     Private Shared _cachedMotherboardId As String = ""
-    Private Shared _cachedLoaded10 As Boolean = False
+    Private Shared _motherboardIdLoaded As Boolean = False
     Private Shared _cachedSystemId As String = ""
-    Private Shared _cachedLoaded11 As Boolean = False
-    Private Shared _cachedText12 As String = ""
-    Private Shared _cachedLoaded12 As Boolean = False
+    Private Shared _systemIdLoaded As Boolean = False
+    Private Shared _cachedVolumeId As String = ""
+    Private Shared _volumeIdLoaded As Boolean = False
 
     ''' <summary>
     ''' Each flag picks what feeds its block: the hardware value when set, or a hash of the text
     ''' built so far when clear. A key can only be reproduced with the same four flags, and the
     ''' blocks must stay in this order because later blocks hash earlier ones.
     ''' </summary>
-    Friend Shared Function ComputeHashKey(ByVal b As Boolean, ByVal e As Boolean, ByVal i As Boolean, ByVal j As Boolean) As String
+    Friend Shared Function ComputeHashKey(ByVal useProcessor As Boolean, ByVal useProductUuid As Boolean, ByVal useExtended As Boolean, ByVal useSecondDisk As Boolean) As String
         Dim o As String = ""
         Security.Cryptography.RSACryptoServiceProvider.UseMachineKeyStore = True
         Dim p As New Security.Cryptography.MD5CryptoServiceProvider
         Dim hash() As Byte
-        If b Then
+        If useProcessor Then
             ' Unicode here is UTF-16, so the same value hashed through a different encoding gives
-            ' a different key.
+            ' a different o.
             hash = p.ComputeHash(System.Text.Encoding.Unicode.GetBytes(GetProcessorId()))
             o &= hash(3).ToString(Strings.GetString(13234))
             o &= hash(11).ToString(Strings.GetString(13242)) & Strings.GetString(13250)
@@ -55,7 +55,7 @@ Partial Friend NotInheritable Class AesCipher
             ' this point.
             o = Strings.GetString(13256)
         End If
-        If e Then
+        If useProductUuid Then
             hash = p.ComputeHash(System.Text.Encoding.Unicode.GetBytes(GetProductUuid()))
             o &= hash(3).ToString(Strings.GetString(13270))
             o &= hash(11).ToString(Strings.GetString(13278)) & Strings.GetString(13286)
@@ -64,7 +64,7 @@ Partial Friend NotInheritable Class AesCipher
             o &= hash(15).ToString(Strings.GetString(13292))
             o &= hash(7).ToString(Strings.GetString(13300)) & Strings.GetString(13308)
         End If
-        If i Then
+        If useExtended Then
             hash = p.ComputeHash(System.Text.Encoding.Unicode.GetBytes(GetExtendedId()))
             o &= hash(3).ToString(Strings.GetString(13314))
             o &= hash(11).ToString(Strings.GetString(13322)) & Strings.GetString(13330)
@@ -73,7 +73,7 @@ Partial Friend NotInheritable Class AesCipher
             o &= hash(2).ToString(Strings.GetString(13336))
             o &= hash(14).ToString(Strings.GetString(13344)) & Strings.GetString(13352)
         End If
-        If j Then
+        If useSecondDisk Then
             hash = p.ComputeHash(System.Text.Encoding.Unicode.GetBytes(GetSecondDiskDeviceKey()))
             o &= hash(3).ToString(Strings.GetString(13358))
             o &= hash(11).ToString(Strings.GetString(13366)) & Strings.GetString(13374)
@@ -95,13 +95,12 @@ Partial Friend NotInheritable Class AesCipher
     ''' cached and returned from then on.
     ''' </summary>
     Private Shared Function GetDiskDeviceKey() As String
-        If _cachedLoaded01 Then
+        If _diskDeviceKeyLoaded Then
             Return _cachedDiskDeviceKey
         End If
-        _cachedLoaded01 = True
+        _diskDeviceKeyLoaded = True
         Try
             Dim s As String = String.Empty
-            Dim oib As String = String.Empty
             Dim mc As New ManagementClass(Strings.GetString(13418))
             Dim moc As ManagementObjectCollection = mc.GetInstances
             ' The first instance that passes every check wins. Any check that fails clears s so
@@ -152,8 +151,8 @@ Partial Friend NotInheritable Class AesCipher
             If _cachedDiskDeviceKey.Length > 0 Then
                 ' Only the text after the last backslash is kept, e.g. "A\B\C" becomes "C". A
                 ' value with no backslash is kept whole.
-                Dim _parts() As String = _cachedDiskDeviceKey.Split(New Char() {"\"c})
-                _cachedDiskDeviceKey = _parts(_parts.Length - 1)
+                Dim parts() As String = _cachedDiskDeviceKey.Split(New Char() {"\"c})
+                _cachedDiskDeviceKey = parts(parts.Length - 1)
             End If
         Catch
             _cachedDiskDeviceKey = ""
@@ -166,13 +165,12 @@ Partial Friend NotInheritable Class AesCipher
     ''' set of rejection checks.
     ''' </summary>
     Private Shared Function GetSecondDiskDeviceKey() As String
-        If _cachedLoaded02 Then
+        If _secondDiskDeviceKeyLoaded Then
             Return _cachedSecondDiskDeviceKey
         End If
-        _cachedLoaded02 = True
+        _secondDiskDeviceKeyLoaded = True
         Try
             Dim s As String = String.Empty
-            Dim oib As String = String.Empty
             Dim mc As New ManagementClass(Strings.GetString(13778))
             Dim moc As ManagementObjectCollection = mc.GetInstances
             For Each mo As ManagementObject In moc
@@ -212,8 +210,8 @@ Partial Friend NotInheritable Class AesCipher
             End If
             _cachedSecondDiskDeviceKey = s
             If _cachedSecondDiskDeviceKey.Length > 0 Then
-                Dim _parts() As String = _cachedSecondDiskDeviceKey.Split(New Char() {"\"c})
-                _cachedSecondDiskDeviceKey = _parts(_parts.Length - 1)
+                Dim parts() As String = _cachedSecondDiskDeviceKey.Split(New Char() {"\"c})
+                _cachedSecondDiskDeviceKey = parts(parts.Length - 1)
             End If
         Catch
             _cachedSecondDiskDeviceKey = ""
@@ -222,10 +220,10 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Private Shared Function GetFallbackId() As String
-        If _cachedLoaded03 Then
+        If _fallbackIdLoaded Then
             Return _cachedFallbackId
         End If
-        _cachedLoaded03 = True
+        _fallbackIdLoaded = True
         Try
             ' Any exception caches a fixed text instead of an empty one, so this value is never
             ' empty after a failure.
@@ -241,10 +239,9 @@ Partial Friend NotInheritable Class AesCipher
     ''' loop. The flag is set even when the whole query fails.
     ''' </summary>
     Private Shared Function GetProcessorId() As String
-        If Not _cachedLoaded04 Then
+        If Not _processorIdLoaded Then
             Try
                 Dim s As String = String.Empty
-                Dim oib As String = String.Empty
                 Dim mc As New ManagementClass(Strings.GetString(14084))
                 Dim moc As ManagementObjectCollection = mc.GetInstances
                 For Each mo As ManagementObject In moc
@@ -263,7 +260,7 @@ Partial Friend NotInheritable Class AesCipher
                 _cachedProcessorId = s
             Catch
             End Try
-            _cachedLoaded04 = True
+            _processorIdLoaded = True
         End If
         If _cachedProcessorId = String.Empty Then
             _cachedProcessorId = ""
@@ -287,8 +284,7 @@ Partial Friend NotInheritable Class AesCipher
                 For Each mo As ManagementObject In moc
                     If s = String.Empty Then
                         Try
-                            Dim temp As String = mo.Properties(Strings.GetString(14186)).Value.ToString
-                            s = temp
+                            s = mo.Properties(Strings.GetString(14186)).Value.ToString
                             If s.Length = 0 Then
                                 s = String.Empty
                             Else
@@ -347,7 +343,7 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Private Shared Function GetProductUuid() As String
-        If Not _cachedLoaded07 Then
+        If Not _productUuidLoaded Then
             Try
                 ' The network adapter value is used first. The query below runs only when that
                 ' comes back empty. If it comes back as Nothing, s.Length throws and the cached
@@ -381,7 +377,7 @@ Partial Friend NotInheritable Class AesCipher
                 _cachedProductUuid = s
             Catch
             End Try
-            _cachedLoaded07 = True
+            _productUuidLoaded = True
         End If
         If _cachedProductUuid = String.Empty Then
             _cachedProductUuid = ""
@@ -390,7 +386,7 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Private Shared Function GetCompositeId() As String
-        If Not _cachedLoaded08 Then
+        If Not _compositeIdLoaded Then
             Try
                 ' The separator is kept even when a part is empty, so each part stays at a fixed
                 ' position. The parts come from cached lookups, so each query runs once even when
@@ -398,7 +394,7 @@ Partial Friend NotInheritable Class AesCipher
                 _cachedCompositeId = GetMotherboardId() & Strings.GetString(14574) & GetSystemId()
             Catch
             End Try
-            _cachedLoaded08 = True
+            _compositeIdLoaded = True
         End If
         If _cachedCompositeId = String.Empty Then
             _cachedCompositeId = ""
@@ -407,12 +403,12 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Private Shared Function GetExtendedId() As String
-        If Not _cachedLoaded09 Then
+        If Not _extendedIdLoaded Then
             Try
                 _cachedExtendedId = GetMotherboardId() & Strings.GetString(14580) & GetSystemId() & Strings.GetString(14586) & GetVolumeId()
             Catch
             End Try
-            _cachedLoaded09 = True
+            _extendedIdLoaded = True
         End If
         If _cachedExtendedId = String.Empty Then
             _cachedExtendedId = ""
@@ -425,9 +421,9 @@ Partial Friend NotInheritable Class AesCipher
     ''' wrapper caches that result without its own Try.
     ''' </summary>
     Private Shared Function GetMotherboardId() As String
-        If Not _cachedLoaded10 Then
+        If Not _motherboardIdLoaded Then
             _cachedMotherboardId = QueryMotherboardId()
-            _cachedLoaded10 = True
+            _motherboardIdLoaded = True
         End If
         Return _cachedMotherboardId
     End Function
@@ -438,7 +434,6 @@ Partial Friend NotInheritable Class AesCipher
     Private Shared Function QueryMotherboardId() As String
         Try
             Dim s As String = String.Empty
-            Dim oib As String = String.Empty
             Dim mc As New ManagementClass(Strings.GetString(14592))
             Dim moc As ManagementObjectCollection = mc.GetInstances
             For Each mo As ManagementObject In moc
@@ -468,9 +463,9 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Private Shared Function GetSystemId() As String
-        If Not _cachedLoaded11 Then
+        If Not _systemIdLoaded Then
             _cachedSystemId = QuerySystemId()
-            _cachedLoaded11 = True
+            _systemIdLoaded = True
         End If
         Return _cachedSystemId
     End Function
@@ -481,7 +476,6 @@ Partial Friend NotInheritable Class AesCipher
     Private Shared Function QuerySystemId() As String
         Try
             Dim s As String = String.Empty
-            Dim oib As String = String.Empty
             Dim mc As New ManagementClass(Strings.GetString(14680))
             Dim moc As ManagementObjectCollection = mc.GetInstances
             For Each mo As ManagementObject In moc
@@ -511,11 +505,11 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Friend Shared Function GetVolumeId() As String
-        If Not _cachedLoaded12 Then
-            _cachedText12 = QueryVolumeId()
-            _cachedLoaded12 = True
+        If Not _volumeIdLoaded Then
+            _cachedVolumeId = QueryVolumeId()
+            _volumeIdLoaded = True
         End If
-        Return _cachedText12
+        Return _cachedVolumeId
     End Function
 
     ''' <summary>
@@ -524,7 +518,6 @@ Partial Friend NotInheritable Class AesCipher
     Private Shared Function QueryVolumeId() As String
         Try
             Dim s As String = String.Empty
-            Dim oib As String = String.Empty
             Dim mc As New ManagementClass(Strings.GetString(14798))
             Dim moc As ManagementObjectCollection = mc.GetInstances
             For Each mo As ManagementObject In moc
@@ -558,7 +551,7 @@ Partial Friend NotInheritable Class AesCipher
     ''' first instance of each query is used.
     ''' </summary>
     Friend Shared Function CollectDeviceInfo() As ConfigSource
-        Dim _info As New ConfigSource
+        Dim info As New ConfigSource
         Dim moc As ManagementObjectCollection = Nothing
         Dim mc As ManagementClass = Nothing
         Try
@@ -585,7 +578,7 @@ Partial Friend NotInheritable Class AesCipher
                 Else
                     oInfo.AddValue(Strings.GetString(15250), "", "")
                 End If
-                _info.Sections().Add(oInfo)
+                info.Sections().Add(oInfo)
                 Exit For
             Next
         Catch
@@ -601,7 +594,7 @@ Partial Friend NotInheritable Class AesCipher
                 Else
                     oInfo.AddValue(Strings.GetString(15420), "", "")
                 End If
-                _info.Sections().Add(oInfo)
+                info.Sections().Add(oInfo)
                 Exit For
             Next
         Catch
@@ -627,12 +620,12 @@ Partial Friend NotInheritable Class AesCipher
                 Else
                     oInfo.AddValue(Strings.GetString(15742), "", "")
                 End If
-                _info.Sections().Add(oInfo)
+                info.Sections().Add(oInfo)
                 Exit For
             Next
         Catch
         End Try
-        Return _info
+        Return info
     End Function
 
     Public Function ToHexString() As String
@@ -650,13 +643,13 @@ Partial Friend NotInheritable Class AesCipher
     ''' bytes 20 and 24. Month and day follow, giving four bytes in all. The year format must yield
     ''' at least four characters.
     ''' </summary>
-    Public Shared Function EncodeDate(ByVal b As DateTime) As String
+    Public Shared Function EncodeDate(ByVal value As DateTime) As String
         Dim buf(3) As Byte
 
-        buf(0) = Convert.ToByte(b.Year.ToString(Strings.GetString(15776)).Substring(0, 2))
-        buf(1) = Convert.ToByte(b.Year.ToString(Strings.GetString(15784)).Substring(2, 2))
-        buf(2) = Convert.ToByte(b.Month)
-        buf(3) = Convert.ToByte(b.Day)
+        buf(0) = Convert.ToByte(value.Year.ToString(Strings.GetString(15776)).Substring(0, 2))
+        buf(1) = Convert.ToByte(value.Year.ToString(Strings.GetString(15784)).Substring(2, 2))
+        buf(2) = Convert.ToByte(value.Month)
+        buf(3) = Convert.ToByte(value.Day)
         Return EncodeBytes(buf)
     End Function
 
@@ -665,37 +658,36 @@ Partial Friend NotInheritable Class AesCipher
     ''' full group are ignored. A group above 255 throws OverflowException, and non-digits throw
     ''' FormatException.
     ''' </summary>
-    Public Shared Function DecodeDate(ByVal b As String) As DateTime
+    Public Shared Function DecodeDate(ByVal digits As String) As DateTime
         Dim buffer() As Byte
-        ReDim buffer(b.Length \ 3 - 1)
-        For i As Integer = 0 To b.Length \ 3 - 1
-            buffer(i) = Convert.ToByte((b.Substring(i * 3, 3)))
+        ReDim buffer(digits.Length \ 3 - 1)
+        For i As Integer = 0 To digits.Length \ 3 - 1
+            buffer(i) = Convert.ToByte(digits.Substring(i * 3, 3))
         Next
         Dim stream As New System.IO.MemoryStream
         stream.Write(buffer, 0, buffer.Length)
         stream.Position = 0
-        Dim o As New AesCipher
-        buffer = o.DecryptStream(stream, True)
+        Dim cipher As New AesCipher
+        buffer = cipher.DecryptStream(stream, True)
         ' To undo EncodeDate, this format must pad to two digits, e.g. bytes 20 and 5 must give
         ' "2005", not "205".
-        Dim i2 As Integer = Convert.ToInt32(buffer(0).ToString(Strings.GetString(15792)) & buffer(1).ToString(Strings.GetString(15800)))
-        Dim i3 As Integer = Convert.ToInt32(buffer(2))
-        Dim i4 As Integer = Convert.ToInt32(buffer(3))
+        Dim year As Integer = Convert.ToInt32(buffer(0).ToString(Strings.GetString(15792)) & buffer(1).ToString(Strings.GetString(15800)))
+        Dim month As Integer = Convert.ToInt32(buffer(2))
+        Dim day As Integer = Convert.ToInt32(buffer(3))
 
         ' An invalid month or day, or a year out of range, throws ArgumentOutOfRangeException
         ' here.
-        Dim x As New DateTime(i2, i3, i4)
-        Return x
+        Return New DateTime(year, month, day)
     End Function
 
     ''' <summary>
     ''' The decoders read three characters per byte, so this format must give exactly three for
     ''' every value from 0 to 255, e.g. 7 as "007".
     ''' </summary>
-    Public Shared Function BytesToDigits(ByVal b() As Byte) As String
+    Public Shared Function BytesToDigits(ByVal bytes() As Byte) As String
         Dim s As String = ""
-        For i As Integer = 0 To b.Length - 1
-            s &= b(i).ToString(Strings.GetString(15808))
+        For i As Integer = 0 To bytes.Length - 1
+            s &= bytes(i).ToString(Strings.GetString(15808))
         Next
         Return s
     End Function
@@ -704,95 +696,95 @@ Partial Friend NotInheritable Class AesCipher
     ''' This is the inverse of DecodeDigitsToString and DecryptStream. It encrypts with the
     ''' no-argument key path and writes digits in groups of three.
     ''' </summary>
-    Public Shared Function EncodeBytes(ByVal b() As Byte) As String
+    Public Shared Function EncodeBytes(ByVal bytes() As Byte) As String
         Dim stream As New System.IO.MemoryStream
-        stream.Write(b, 0, b.Length)
+        stream.Write(bytes, 0, bytes.Length)
         stream.Position = 0
-        Dim o As New AesCipher
-        Return BytesToDigits(o.EncryptStream(stream, True))
+        Dim cipher As New AesCipher
+        Return BytesToDigits(cipher.EncryptStream(stream, True))
     End Function
 
     ''' <summary>
     ''' The result is a SHA-256 of the Base64 ciphertext, so it cannot be decrypted, only recomputed
     ''' and compared.
     ''' </summary>
-    Public Shared Function EncryptToBase64Url(ByVal b As String, ByVal e() As Byte) As String
-        Dim original(b.Length - 1) As Byte
-        For i As Integer = 0 To b.Length - 1
+    Public Shared Function EncryptToBase64Url(ByVal text As String, ByVal key() As Byte) As String
+        Dim original(text.Length - 1) As Byte
+        For i As Integer = 0 To text.Length - 1
             ' Convert.ToByte throws OverflowException for any character above 255, so input is
             ' limited to that range. An empty string gives an empty array.
-            original(i) = Convert.ToByte(b(i))
+            original(i) = Convert.ToByte(text(i))
         Next
         Dim stream As New System.IO.MemoryStream
         stream.Write(original, 0, original.Length)
         stream.Position = 0
-        Dim o As New AesCipher
-        Dim b2() As Byte = o.EncryptStreamWithKeyAndIv(stream, e, True)
-        Return ComputeSha256Base64(Convert.ToBase64String(b2))
+        Dim cipher As New AesCipher
+        Dim encrypted() As Byte = cipher.EncryptStreamWithKeyAndIv(stream, key, True)
+        Return ComputeSha256Base64(Convert.ToBase64String(encrypted))
     End Function
 
     ''' <summary>
-    ''' Only DecryptFromBase64 with the same byte array e can reverse this.
+    ''' Only DecryptFromBase64 with the same key can reverse this.
     ''' </summary>
-    Public Shared Function EncryptToBase64(ByVal b As String, ByVal e() As Byte) As String
-        Dim original(b.Length - 1) As Byte
-        For i As Integer = 0 To b.Length - 1
-            original(i) = Convert.ToByte(b(i))
+    Public Shared Function EncryptToBase64(ByVal text As String, ByVal key() As Byte) As String
+        Dim original(text.Length - 1) As Byte
+        For i As Integer = 0 To text.Length - 1
+            original(i) = Convert.ToByte(text(i))
         Next
         Dim stream As New System.IO.MemoryStream
         stream.Write(original, 0, original.Length)
         stream.Position = 0
-        Dim o As New AesCipher
-        Dim b2() As Byte = o.EncryptStreamWithKeyAndIv(stream, e, True)
-        Return Convert.ToBase64String(b2)
+        Dim cipher As New AesCipher
+        Dim encrypted() As Byte = cipher.EncryptStreamWithKeyAndIv(stream, key, True)
+        Return Convert.ToBase64String(encrypted)
     End Function
 
-    Public Shared Function DecryptFromBase64(ByVal b As String, ByVal e() As Byte) As String
-        Dim original() As Byte = Convert.FromBase64String(b)
+    Public Shared Function DecryptFromBase64(ByVal encoded As String, ByVal key() As Byte) As String
+        Dim original() As Byte = Convert.FromBase64String(encoded)
         Dim stream As New System.IO.MemoryStream
         stream.Write(original, 0, original.Length)
         stream.Position = 0
-        Dim o As New AesCipher
-        Dim b2() As Byte = o.DecryptStreamWithKeyAndIv(stream, e, True)
+        Dim cipher As New AesCipher
+        Dim decrypted() As Byte = cipher.DecryptStreamWithKeyAndIv(stream, key, True)
 
-        Dim x As String = ""
-        For i As Integer = 0 To b2.Length - 1
+        Dim text As String = ""
+        For i As Integer = 0 To decrypted.Length - 1
             ' ChrW maps each byte back to a character from 0 to 255, so a round trip keeps only
             ' text that passed the ToByte step.
-            x &= ChrW(b2(i))
+            text &= ChrW(decrypted(i))
         Next
-        Return x
+        Return text
     End Function
 
     ''' <summary>
     ''' This is the inverse of DecodeDigitsToString. Characters above 255 throw OverflowException.
     ''' </summary>
-    Public Shared Function StringToEncodedDigits(ByVal b As String) As String
-        Dim b2(b.Length - 1) As Byte
-        For i As Integer = 0 To b.Length - 1
-            b2(i) = Convert.ToByte(b(i))
+    Public Shared Function StringToEncodedDigits(ByVal text As String) As String
+        Dim bytes(text.Length - 1) As Byte
+        For i As Integer = 0 To text.Length - 1
+            bytes(i) = Convert.ToByte(text(i))
         Next
-        Return EncodeBytes(b2)
+        Return EncodeBytes(bytes)
     End Function
 
     ''' <summary>
     ''' This uses the same three-digit grouping and failure rules as DecodeDate.
     ''' </summary>
-    Public Shared Function DecodeDigitsToString(ByVal b As String) As String
+    Public Shared Function DecodeDigitsToString(ByVal digits As String) As String
         Dim original() As Byte
-        ReDim original(b.Length \ 3 - 1)
-        For i As Integer = 0 To b.Length \ 3 - 1
-            original(i) = Convert.ToByte((b.Substring(i * 3, 3)))
+        ReDim original(digits.Length \ 3 - 1)
+        For i As Integer = 0 To digits.Length \ 3 - 1
+            original(i) = Convert.ToByte(digits.Substring(i * 3, 3))
         Next
         Dim stream As New System.IO.MemoryStream
         stream.Write(original, 0, original.Length)
         stream.Position = 0
-        Dim o As New AesCipher
-        Dim b2() As Byte = o.DecryptStream(stream, True)
+        Dim cipher As New AesCipher
+        Dim decrypted() As Byte = cipher.DecryptStream(stream, True)
 
         Dim s As String = ""
-        For i As Integer = 0 To b2.Length - 1
-            s &= Convert.ToChar((b2(i)))
+        For i As Integer = 0 To decrypted.Length - 1
+            s &= Convert.ToChar(decrypted(i))
         Next
         Return s
     End Function
