@@ -16,19 +16,19 @@ Partial Friend NotInheritable Class SystemInfo
     ''' enabled source returns "", the next one starts without a separator, so positions within the
     ''' result are not fixed.
     ''' </summary>
-    Friend Shared Function ComposeIdentifier(ByVal b As Boolean, ByVal e As Boolean, ByVal i As Boolean, ByVal j As Boolean) As String
+    Friend Shared Function ComposeIdentifier(ByVal includeHardwareId As Boolean, ByVal includeAdapterAddress As Boolean, ByVal includeProcessorDisk As Boolean, ByVal includeSystemSerial As Boolean) As String
 
         Dim o As String = ""
-        If b Then o = GetHardwareId()
-        If e Then
+        If includeHardwareId Then o = GetHardwareId()
+        If includeAdapterAddress Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13376)
             o += GetAdapterAddress()
         End If
-        If i = True Then
+        If includeProcessorDisk Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13382)
             o += GetProcessorDiskId()
         End If
-        If j = True Then
+        If includeSystemSerial Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13388)
             o += GetSystemSerial()
         End If
@@ -42,19 +42,19 @@ Partial Friend NotInheritable Class SystemInfo
     ''' processor with disk and board, and hardware id. Its separators use their own resource ids,
     ''' so results are only comparable with results of this method.
     ''' </summary>
-    Friend Shared Function ComposeIdentifierV2(ByVal b As Boolean, ByVal e As Boolean, ByVal i As Boolean, ByVal j As Boolean) As String
+    Friend Shared Function ComposeIdentifierV2(ByVal includeBoardSerial As Boolean, ByVal includeVolumeOrAdapterId As Boolean, ByVal includeProcessorDiskBoard As Boolean, ByVal includeHardwareId As Boolean) As String
 
         Dim o As String = ""
-        If b Then o = GetBoardSerial()
-        If e Then
+        If includeBoardSerial Then o = GetBoardSerial()
+        If includeVolumeOrAdapterId Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13394)
             o += GetVolumeOrAdapterId()
         End If
-        If i = True Then
+        If includeProcessorDiskBoard Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13400)
             o += GetProcessorDiskBoardId()
         End If
-        If j = True Then
+        If includeHardwareId Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13406)
             o += GetHardwareId()
         End If
@@ -65,19 +65,19 @@ Partial Friend NotInheritable Class SystemInfo
     ''' <summary>
     ''' This is identical to ComposeIdentifierV2 except that the last slot uses the disk model.
     ''' </summary>
-    Friend Shared Function ComposeIdentifierV3(ByVal b As Boolean, ByVal e As Boolean, ByVal i As Boolean, ByVal j As Boolean) As String
+    Friend Shared Function ComposeIdentifierV3(ByVal includeBoardSerial As Boolean, ByVal includeVolumeOrAdapterId As Boolean, ByVal includeProcessorDiskBoard As Boolean, ByVal includeDiskModel As Boolean) As String
 
         Dim o As String = ""
-        If b Then o = GetBoardSerial()
-        If e Then
+        If includeBoardSerial Then o = GetBoardSerial()
+        If includeVolumeOrAdapterId Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13412)
             o += GetVolumeOrAdapterId()
         End If
-        If i = True Then
+        If includeProcessorDiskBoard Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13418)
             o += GetProcessorDiskBoardId()
         End If
-        If j = True Then
+        If includeDiskModel Then
             If o.Length > 0 Then o += ResourceStrings.GetString(13424)
             o += GetDiskModel()
         End If
@@ -90,61 +90,62 @@ Partial Friend NotInheritable Class SystemInfo
     ''' The result has a fixed number of slots whatever the flags are: four pairs of bytes plus a
     ''' final pair.
     ''' </summary>
-    Friend Shared Function ComposeHashedIdentifier(ByVal b As Boolean, ByVal e As Boolean, ByVal i As Boolean, ByVal j As Boolean) As String
+    Friend Shared Function ComposeHashedIdentifier(ByVal useBoardSerial As Boolean, ByVal useVolumeOrAdapterId As Boolean, ByVal useProcessorDiskBoard As Boolean, ByVal useDiskIdentifier As Boolean) As String
 
         Dim o As String = ""
         ' This is a static, process-wide setting. It affects every RSACryptoServiceProvider
         ' created later in the process, not only this method; the MD5 hash below does not read it.
         RSACryptoServiceProvider.UseMachineKeyStore = True
         Dim p As New MD5CryptoServiceProvider
-        If b Then
+        Dim hash As Byte()
+        If useBoardSerial Then
             ' MD5 yields 16 bytes, so indices 0 to 15 are valid. Each slot appends two formatted
             ' bytes and a separator. Changing the encoding, an index or a format string changes
             ' every code already issued.
-            Dim x As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(GetBoardSerial()))
-            o += x.ElementAt(3).ToString(ResourceStrings.GetString(13430))
-            o += x.ElementAt(11).ToString(ResourceStrings.GetString(13438)) & ResourceStrings.GetString(13446)
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(GetBoardSerial()))
+            o += hash(3).ToString(ResourceStrings.GetString(13430))
+            o += hash(11).ToString(ResourceStrings.GetString(13438)) & ResourceStrings.GetString(13446)
         Else
             ' A disabled first slot starts from a fixed string rather than from "". The later
             ' fallback hashes therefore never run on empty input.
             o = ResourceStrings.GetString(13452)
         End If
-        If e Then
-            Dim y As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(GetVolumeOrAdapterId()))
-            o += y.ElementAt(3).ToString(ResourceStrings.GetString(13466))
-            o += y.ElementAt(11).ToString(ResourceStrings.GetString(13474)) & ResourceStrings.GetString(13482)
+        If useVolumeOrAdapterId Then
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(GetVolumeOrAdapterId()))
+            o += hash(3).ToString(ResourceStrings.GetString(13466))
+            o += hash(11).ToString(ResourceStrings.GetString(13474)) & ResourceStrings.GetString(13482)
         Else
             ' When a source is switched off, its slot hashes the text built so far. Every slot
             ' still adds output, and each such slot depends on all earlier slots. The byte
             ' positions differ from the enabled branch, so switching a flag changes the rest of
             ' the code.
-            Dim [as] As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(o))
-            o += [as].ElementAt(15).ToString(ResourceStrings.GetString(13488))
-            o += [as].ElementAt(7).ToString(ResourceStrings.GetString(13496)) & ResourceStrings.GetString(13504)
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(o))
+            o += hash(15).ToString(ResourceStrings.GetString(13488))
+            o += hash(7).ToString(ResourceStrings.GetString(13496)) & ResourceStrings.GetString(13504)
         End If
-        If i Then
-            Dim by As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(GetProcessorDiskBoardId()))
-            o += by.ElementAt(3).ToString(ResourceStrings.GetString(13510))
-            o += by.ElementAt(11).ToString(ResourceStrings.GetString(13518)) & ResourceStrings.GetString(13526)
+        If useProcessorDiskBoard Then
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(GetProcessorDiskBoardId()))
+            o += hash(3).ToString(ResourceStrings.GetString(13510))
+            o += hash(11).ToString(ResourceStrings.GetString(13518)) & ResourceStrings.GetString(13526)
         Else
-            Dim cp As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(o))
-            o += cp.ElementAt(2).ToString(ResourceStrings.GetString(13532))
-            o += cp.ElementAt(14).ToString(ResourceStrings.GetString(13540)) & ResourceStrings.GetString(13548)
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(o))
+            o += hash(2).ToString(ResourceStrings.GetString(13532))
+            o += hash(14).ToString(ResourceStrings.GetString(13540)) & ResourceStrings.GetString(13548)
         End If
-        If j Then
-            Dim do1 As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(GetDiskIdentifier()))
-            o += do1.ElementAt(3).ToString(ResourceStrings.GetString(13554))
-            o += do1.ElementAt(11).ToString(ResourceStrings.GetString(13562)) & ResourceStrings.GetString(13570)
+        If useDiskIdentifier Then
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(GetDiskIdentifier()))
+            o += hash(3).ToString(ResourceStrings.GetString(13554))
+            o += hash(11).ToString(ResourceStrings.GetString(13562)) & ResourceStrings.GetString(13570)
         Else
-            Dim fx As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(o))
-            o += fx.ElementAt(1).ToString(ResourceStrings.GetString(13576))
-            o += fx.ElementAt(9).ToString(ResourceStrings.GetString(13584)) & ResourceStrings.GetString(13592)
+            hash = p.ComputeHash(Encoding.Unicode.GetBytes(o))
+            o += hash(1).ToString(ResourceStrings.GetString(13576))
+            o += hash(9).ToString(ResourceStrings.GetString(13584)) & ResourceStrings.GetString(13592)
         End If
         ' The last two bytes come from the hash of the whole composed string, so they change if
         ' any earlier slot changes.
-        Dim if1 As Byte() = p.ComputeHash(Encoding.Unicode.GetBytes(o))
-        o += if1.ElementAt(1).ToString(ResourceStrings.GetString(13598))
-        o += if1.ElementAt(9).ToString(ResourceStrings.GetString(13606))
+        hash = p.ComputeHash(Encoding.Unicode.GetBytes(o))
+        o += hash(1).ToString(ResourceStrings.GetString(13598))
+        o += hash(9).ToString(ResourceStrings.GetString(13606))
         Return o
 
     End Function
@@ -162,34 +163,33 @@ Partial Friend NotInheritable Class SystemInfo
             diskModelRead = True
             Try
                 Dim a As String = String.Empty
-                Dim c As String = String.Empty
-                Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(13614))
-                Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-                For Each unmoD As ManagementObject In unmc2
+                Dim mc As New ManagementClass(ResourceStrings.GetString(13614))
+                Dim moc As ManagementObjectCollection = mc.GetInstances
+                For Each mo As ManagementObject In moc
                     Try
                         If a = String.Empty Then
-                            If (Not (unmoD.Properties.Item(ResourceStrings.GetString(13648)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(13674)).Value Is Nothing)) Then
+                            If (Not (mo.Properties.Item(ResourceStrings.GetString(13648)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(13674)).Value Is Nothing)) Then
                                 ' Once a is set, a later throwing check in this instance is caught
                                 ' by the inner Catch. The value read so far is kept. Because a is
                                 ' then non-empty, no later instance is examined.
-                                a = unmoD.Properties.Item(ResourceStrings.GetString(13700)).Value.ToString
+                                a = mo.Properties.Item(ResourceStrings.GetString(13700)).Value.ToString
                                 If a.Length > 0 Then
                                     If a.IndexOf(ResourceStrings.GetString(13726)) >= 0 Then
                                         a = ""
                                     End If
                                 End If
-                                If (Not (unmoD.Properties.Item(ResourceStrings.GetString(13744)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(13766)).Value Is Nothing)) Then
+                                If (Not (mo.Properties.Item(ResourceStrings.GetString(13744)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(13766)).Value Is Nothing)) Then
                                     ' Only the property value is upper-cased. The search text must
                                     ' itself be upper case to match.
-                                    If unmoD.Properties.Item(ResourceStrings.GetString(13788)).Value.ToString.ToUpper.IndexOf(ResourceStrings.GetString(13810)) >= 0 Then
+                                    If mo.Properties.Item(ResourceStrings.GetString(13788)).Value.ToString.ToUpper.IndexOf(ResourceStrings.GetString(13810)) >= 0 Then
                                         a = ""
                                     End If
                                 End If
-                                If (Not (unmoD.Properties.Item(ResourceStrings.GetString(13832)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(13862)).Value Is Nothing)) Then
-                                    If unmoD.Properties.Item(ResourceStrings.GetString(13892)).Value.ToString = ResourceStrings.GetString(13922) Then
+                                If (Not (mo.Properties.Item(ResourceStrings.GetString(13832)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(13862)).Value Is Nothing)) Then
+                                    If mo.Properties.Item(ResourceStrings.GetString(13892)).Value.ToString = ResourceStrings.GetString(13922) Then
                                         a = ""
                                     End If
-                                    If unmoD.Properties.Item(ResourceStrings.GetString(13932)).Value.ToString = ResourceStrings.GetString(13962) Then
+                                    If mo.Properties.Item(ResourceStrings.GetString(13932)).Value.ToString = ResourceStrings.GetString(13962) Then
                                         a = ""
                                     End If
                                 End If
@@ -202,7 +202,7 @@ Partial Friend NotInheritable Class SystemInfo
                         End If
                     Catch
                     End Try
-                Next unmoD
+                Next mo
                 If (a = String.Empty) Then
                     a = ""
                 End If
@@ -210,8 +210,8 @@ Partial Friend NotInheritable Class SystemInfo
                 If (diskModel.Length > 0) Then
                     ' Only the text after the last backslash is kept, so "A\B\C" becomes "C". A
                     ' value with no backslash is unchanged.
-                    Dim p() As String = diskModel.Split("\"c)
-                    diskModel = p.ElementAt(p.Length - 1)
+                    Dim parts() As String = diskModel.Split("\"c)
+                    diskModel = parts(parts.Length - 1)
                 End If
             Catch
                 diskModel = ""
@@ -233,14 +233,13 @@ Partial Friend NotInheritable Class SystemInfo
             diskIdentifierRead = True
             Try
                 Dim a As String = String.Empty
-                Dim c As String = String.Empty
-                Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(13974))
-                Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-                For Each unmoD As ManagementObject In unmc2
+                Dim mc As New ManagementClass(ResourceStrings.GetString(13974))
+                Dim moc As ManagementObjectCollection = mc.GetInstances
+                For Each mo As ManagementObject In moc
                     Try
                         If a = String.Empty Then
-                            If (Not (unmoD.Properties.Item(ResourceStrings.GetString(14008)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(14034)).Value Is Nothing)) Then
-                                a = unmoD.Properties.Item(ResourceStrings.GetString(14060)).Value.ToString
+                            If (Not (mo.Properties.Item(ResourceStrings.GetString(14008)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(14034)).Value Is Nothing)) Then
+                                a = mo.Properties.Item(ResourceStrings.GetString(14060)).Value.ToString
 
                                 If a.Length > 0 Then
                                     If a.IndexOf(ResourceStrings.GetString(14086)) >= 0 Then
@@ -250,11 +249,11 @@ Partial Friend NotInheritable Class SystemInfo
 
                                 ' A match on either comparison discards the value read from this
                                 ' instance, and the search moves on to the next one.
-                                If (Not (unmoD.Properties.Item(ResourceStrings.GetString(14104)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(14134)).Value Is Nothing)) Then
-                                    If unmoD.Properties.Item(ResourceStrings.GetString(14164)).Value.ToString = ResourceStrings.GetString(14194) Then
+                                If (Not (mo.Properties.Item(ResourceStrings.GetString(14104)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(14134)).Value Is Nothing)) Then
+                                    If mo.Properties.Item(ResourceStrings.GetString(14164)).Value.ToString = ResourceStrings.GetString(14194) Then
                                         a = ""
                                     End If
-                                    If unmoD.Properties.Item(ResourceStrings.GetString(14204)).Value.ToString = ResourceStrings.GetString(14234) Then
+                                    If mo.Properties.Item(ResourceStrings.GetString(14204)).Value.ToString = ResourceStrings.GetString(14234) Then
                                         a = ""
                                     End If
                                 End If
@@ -267,7 +266,7 @@ Partial Friend NotInheritable Class SystemInfo
                         End If
                     Catch
                     End Try
-                Next unmoD
+                Next mo
                 If (a = String.Empty) Then
                     a = ""
                 End If
@@ -275,8 +274,8 @@ Partial Friend NotInheritable Class SystemInfo
 
                 If (diskIdentifier.Length > 0) Then
                     ' Only the last backslash-separated segment is kept. "X\Y" becomes "Y".
-                    Dim p() As String = diskIdentifier.Split("\"c)
-                    diskIdentifier = p.ElementAt(p.Length - 1)
+                    Dim parts() As String = diskIdentifier.Split("\"c)
+                    diskIdentifier = parts(parts.Length - 1)
                 End If
             Catch : diskIdentifier = ""
             End Try
@@ -317,15 +316,14 @@ Partial Friend NotInheritable Class SystemInfo
         If boardSerialRead = False Then
             Try
                 Dim a As String = String.Empty
-                Dim c As String = String.Empty
-                Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14280))
-                Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-                For Each unmoD As ManagementObject In unmc2
+                Dim mc As New ManagementClass(ResourceStrings.GetString(14280))
+                Dim moc As ManagementObjectCollection = mc.GetInstances
+                For Each mo As ManagementObject In moc
                     ' Instances are read until one gives a non-empty serial. An instance that
                     ' throws is skipped.
                     If a = String.Empty Then
                         Try
-                            a = unmoD.Properties.Item(ResourceStrings.GetString(14314)).Value.ToString
+                            a = mo.Properties.Item(ResourceStrings.GetString(14314)).Value.ToString
                             If a.Length = 0 Then
                                 a = String.Empty
                             Else
@@ -334,7 +332,7 @@ Partial Friend NotInheritable Class SystemInfo
                         Catch
                         End Try
                     End If
-                Next unmoD
+                Next mo
                 boardSerial = a
             Catch
             End Try
@@ -360,14 +358,13 @@ Partial Friend NotInheritable Class SystemInfo
 
             Try
                 If (a = String.Empty) Then
-                    Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14340))
-                    Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
+                    Dim mc As New ManagementClass(ResourceStrings.GetString(14340))
+                    Dim moc As ManagementObjectCollection = mc.GetInstances
 
-                    For Each unmo As ManagementObject In unmc2
+                    For Each mo As ManagementObject In moc
                         If a = String.Empty Then
                             Try
-                                Dim w As String = unmo.Properties.Item(ResourceStrings.GetString(14382)).Value.ToString
-                                a = w
+                                a = mo.Properties.Item(ResourceStrings.GetString(14382)).Value.ToString
                                 If a.Length = 0 Then
                                     a = String.Empty
                                 Else
@@ -375,7 +372,7 @@ Partial Friend NotInheritable Class SystemInfo
                                 End If
                             Catch : End Try
                         End If
-                    Next unmo
+                    Next mo
                 End If
             Catch : End Try
 
@@ -399,9 +396,9 @@ Partial Friend NotInheritable Class SystemInfo
         If adapterAddressRead = False Then
             Try
                 Dim s As String = String.Empty
-                Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14410))
-                Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-                For Each unmoD As ManagementObject In unmc2
+                Dim mc As New ManagementClass(ResourceStrings.GetString(14410))
+                Dim moc As ManagementObjectCollection = mc.GetInstances
+                For Each mo As ManagementObject In moc
 
                     If (Not s = String.Empty) Then
                         Exit For
@@ -411,16 +408,16 @@ Partial Friend NotInheritable Class SystemInfo
                         ' True and the address property exists. The loop does not stop on
                         ' assignment; it exits at the top of the next pass. If removing the
                         ' separator leaves "", the search continues.
-                        If (Not (unmoD(ResourceStrings.GetString(14480)) Is Nothing)) AndAlso (CType(unmoD(ResourceStrings.GetString(14502)), Boolean)) AndAlso (Not (unmoD(ResourceStrings.GetString(14524)) Is Nothing)) Then
+                        If (Not (mo(ResourceStrings.GetString(14480)) Is Nothing)) AndAlso (CType(mo(ResourceStrings.GetString(14502)), Boolean)) AndAlso (Not (mo(ResourceStrings.GetString(14524)) Is Nothing)) Then
 
-                            s = unmoD(ResourceStrings.GetString(14548)).ToString
+                            s = mo(ResourceStrings.GetString(14548)).ToString
 
                             s = s.Replace(ResourceStrings.GetString(14572), "")
 
                         End If
                     Catch
                     End Try
-                Next unmoD
+                Next mo
                 adapterAddress = s
             Catch
             End Try
@@ -445,31 +442,31 @@ Partial Friend NotInheritable Class SystemInfo
                 ' upper-cased and must be non-empty before use. For the same adapter, it can
                 ' therefore differ in case from GetAdapterAddress, so the two are not
                 ' interchangeable.
-                Dim e1 As String = Global.Configuration.AesCipher.GetVolumeId()
-                If e1.Length = 0 Then
-                    e1 = String.Empty
-                    Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14578))
-                    Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-                    For Each unmoD As ManagementObject In unmc2
+                Dim id As String = Global.Configuration.AesCipher.GetVolumeId()
+                If id.Length = 0 Then
+                    id = String.Empty
+                    Dim mc As New ManagementClass(ResourceStrings.GetString(14578))
+                    Dim moc As ManagementObjectCollection = mc.GetInstances
+                    For Each mo As ManagementObject In moc
 
-                        If (Not e1 = String.Empty) Then
+                        If (Not id = String.Empty) Then
                             Exit For
                         End If
                         Try
-                            If (Not (unmoD(ResourceStrings.GetString(14648)) Is Nothing)) AndAlso (CType(unmoD(ResourceStrings.GetString(14670)), Boolean)) AndAlso (Not (unmoD(ResourceStrings.GetString(14692)) Is Nothing)) AndAlso (unmoD(ResourceStrings.GetString(14716)).ToString.Length > 0) Then
+                            If (Not (mo(ResourceStrings.GetString(14648)) Is Nothing)) AndAlso (CType(mo(ResourceStrings.GetString(14670)), Boolean)) AndAlso (Not (mo(ResourceStrings.GetString(14692)) Is Nothing)) AndAlso (mo(ResourceStrings.GetString(14716)).ToString.Length > 0) Then
 
-                                e1 = unmoD(ResourceStrings.GetString(14740)).ToString.ToUpper
+                                id = mo(ResourceStrings.GetString(14740)).ToString.ToUpper
 
-                                e1 = e1.Replace(ResourceStrings.GetString(14764), "")
+                                id = id.Replace(ResourceStrings.GetString(14764), "")
 
                             End If
                         Catch
                         End Try
-                    Next unmoD
+                    Next mo
                 End If
                 ' If AesCipher.GetVolumeId throws, this line is skipped. The check below then
                 ' turns the unset value into "".
-                volumeOrAdapterId = e1
+                volumeOrAdapterId = id
 
             Catch
             End Try
@@ -548,16 +545,15 @@ Partial Friend NotInheritable Class SystemInfo
     Private Shared Function ReadProcessorId() As String
         Try
             Dim c As String = String.Empty
-            Dim i As String = String.Empty
-            Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14788))
-            Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-            For Each unmoD As ManagementObject In unmc2
+            Dim mc As New ManagementClass(ResourceStrings.GetString(14788))
+            Dim moc As ManagementObjectCollection = mc.GetInstances
+            For Each mo As ManagementObject In moc
                 Try
-                    If (Not (unmoD.Properties.Item(ResourceStrings.GetString(14822)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(14840)).Value Is Nothing)) Then
+                    If (Not (mo.Properties.Item(ResourceStrings.GetString(14822)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(14840)).Value Is Nothing)) Then
                         ' The first instance with a non-empty value wins. Empty values are skipped
                         ' and the next instance is tried.
                         If (c = String.Empty) Then
-                            c = unmoD.Properties.Item(ResourceStrings.GetString(14858)).Value.ToString
+                            c = mo.Properties.Item(ResourceStrings.GetString(14858)).Value.ToString
                             If c.Length = 0 Then
                                 c = String.Empty
                             Else
@@ -567,7 +563,7 @@ Partial Friend NotInheritable Class SystemInfo
                     End If
                 Catch
                 End Try
-            Next unmoD
+            Next mo
             If (c = String.Empty) Then
                 c = ""
             End If
@@ -595,17 +591,16 @@ Partial Friend NotInheritable Class SystemInfo
     Private Shared Function ReadDiskSignature() As String
         Try
             Dim c As String = String.Empty
-            Dim i As String = String.Empty
 
-            Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14876))
+            Dim mc As New ManagementClass(ResourceStrings.GetString(14876))
 
-            Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-            For Each unmoD As ManagementObject In unmc2
+            Dim moc As ManagementObjectCollection = mc.GetInstances
+            For Each mo As ManagementObject In moc
                 Try
                     ' The first instance with a non-empty value is used. Later instances are
                     ' ignored.
-                    If c = String.Empty AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(14910)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(14938)).Value Is Nothing)) Then
-                        c = unmoD.Properties.Item(ResourceStrings.GetString(14966)).Value.ToString
+                    If c = String.Empty AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(14910)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(14938)).Value Is Nothing)) Then
+                        c = mo.Properties.Item(ResourceStrings.GetString(14966)).Value.ToString
                         If c.Length = 0 Then
                             c = String.Empty
                         Else
@@ -614,7 +609,7 @@ Partial Friend NotInheritable Class SystemInfo
                     End If
                 Catch
                 End Try
-            Next unmoD
+            Next mo
             If (c = String.Empty) Then
                 c = ""
             End If
@@ -642,15 +637,14 @@ Partial Friend NotInheritable Class SystemInfo
     Private Shared Function ReadBaseBoardId() As String
         Try
             Dim c As String = String.Empty
-            Dim i As String = String.Empty
-            Dim unusedManagementClass As New ManagementClass(ResourceStrings.GetString(14994))
+            Dim mc As New ManagementClass(ResourceStrings.GetString(14994))
 
-            Dim unmc2 As ManagementObjectCollection = unusedManagementClass.GetInstances
-            For Each unmoD As ManagementObject In unmc2
+            Dim moc As ManagementObjectCollection = mc.GetInstances
+            For Each mo As ManagementObject In moc
 
                 Try
-                    If c = String.Empty AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(15028)) Is Nothing)) AndAlso (Not (unmoD.Properties.Item(ResourceStrings.GetString(15056)).Value Is Nothing)) Then
-                        c = unmoD.Properties.Item(ResourceStrings.GetString(15084)).Value.ToString
+                    If c = String.Empty AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(15028)) Is Nothing)) AndAlso (Not (mo.Properties.Item(ResourceStrings.GetString(15056)).Value Is Nothing)) Then
+                        c = mo.Properties.Item(ResourceStrings.GetString(15084)).Value.ToString
                         If c.Length = 0 Then
                             c = String.Empty
                         Else
@@ -659,7 +653,7 @@ Partial Friend NotInheritable Class SystemInfo
                     End If
                 Catch
                 End Try
-            Next unmoD
+            Next mo
             If (c = String.Empty) Then
                 c = ""
             End If
