@@ -116,18 +116,14 @@ Partial Friend NotInheritable Class AesCipher
         Dim stage As Integer = 0
 
         Try
-            Dim ivBytes As Byte() = iv
-            Dim keyBytes As Byte() = key
-
             Dim cipher As New RijndaelManaged()
             cipher.Mode = CipherMode.CBC
-            Dim transform As ICryptoTransform = cipher.CreateEncryptor(keyBytes, ivBytes)
+            Dim transform As ICryptoTransform = cipher.CreateEncryptor(key, iv)
             'create output stream
             Dim output As New MemoryStream()
             Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
-            Dim plain As Byte() = data
             'write the array into the stream
-            writer.Write(plain, 0, plain.Length)
+            writer.Write(data, 0, data.Length)
             'flush
             writer.FlushFinalBlock()
             Dim result As Byte() = output.ToArray()
@@ -170,9 +166,8 @@ Partial Friend NotInheritable Class AesCipher
             'create output stream
             Dim output As New MemoryStream()
             Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
-            Dim plain As Byte() = data
             'write the array into the stream
-            writer.Write(plain, 0, plain.Length)
+            writer.Write(data, 0, data.Length)
             'flush
             writer.FlushFinalBlock()
             Dim result As Byte() = output.ToArray()
@@ -197,7 +192,6 @@ Partial Friend NotInheritable Class AesCipher
                 ivText = _alternateIv
             End If
 
-            Dim keyBytes As Byte() = key
             Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
             For ivIndex As Integer = 0 To ivText.Length - 1
                 ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
@@ -205,7 +199,7 @@ Partial Friend NotInheritable Class AesCipher
 
             Dim cipher As New RijndaelManaged()
             cipher.Mode = CipherMode.CBC
-            Dim transform As ICryptoTransform = cipher.CreateEncryptor(keyBytes, ivBytes)
+            Dim transform As ICryptoTransform = cipher.CreateEncryptor(key, ivBytes)
             'create output stream
             Dim output As New MemoryStream()
             Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
@@ -240,127 +234,109 @@ Partial Friend NotInheritable Class AesCipher
     End Function
 
     Public Function DecryptStream(source As MemoryStream, useAlternate As Boolean) As Byte()
-        Try
-            Dim keyText As String = _primaryKey
-            Dim ivText As String = _primaryIv
+        Dim keyText As String = _primaryKey
+        Dim ivText As String = _primaryIv
 
-            If useAlternate Then
-                keyText = _alternateKey
-                ivText = _alternateIv
-            End If
+        If useAlternate Then
+            keyText = _alternateKey
+            ivText = _alternateIv
+        End If
 
-            Dim keyBytes As Byte() = New Byte(keyText.Length - 1) {}
-            For keyIndex As Integer = 0 To keyText.Length - 1
-                keyBytes(keyIndex) = Convert.ToByte(keyText(keyIndex))
-            Next
-            Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
-            For ivIndex As Integer = 0 To ivText.Length - 1
-                ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
-            Next
+        Dim keyBytes As Byte() = New Byte(keyText.Length - 1) {}
+        For keyIndex As Integer = 0 To keyText.Length - 1
+            keyBytes(keyIndex) = Convert.ToByte(keyText(keyIndex))
+        Next
+        Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
+        For ivIndex As Integer = 0 To ivText.Length - 1
+            ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
+        Next
 
-            Dim cipher As New RijndaelManaged()
-            cipher.Mode = CipherMode.CBC
-            Dim transform As ICryptoTransform = cipher.CreateDecryptor(keyBytes, ivBytes)
-            Dim output As New MemoryStream()
-            Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
-            Dim encrypted As Byte() = source.ToArray()
-            writer.Write(encrypted, 0, encrypted.Length)
-            'flush
-            writer.FlushFinalBlock()
-            Dim result As Byte() = output.ToArray()
-            output.Close()
-            writer.Close()
-            Return result
-        Catch
-            Throw
-        End Try
+        Dim cipher As New RijndaelManaged()
+        cipher.Mode = CipherMode.CBC
+        Dim transform As ICryptoTransform = cipher.CreateDecryptor(keyBytes, ivBytes)
+        Dim output As New MemoryStream()
+        Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
+        Dim encrypted As Byte() = source.ToArray()
+        writer.Write(encrypted, 0, encrypted.Length)
+        'flush
+        writer.FlushFinalBlock()
+        Dim result As Byte() = output.ToArray()
+        output.Close()
+        writer.Close()
+        Return result
     End Function
 
     Public Function DecryptStreamWithKeyAndIv(source As MemoryStream, key As Byte(), useAlternate As Boolean) As Byte()
-        Try
-            Dim ivText As String = _primaryIv
-            If useAlternate Then
-                ivText = _alternateIv
-            End If
+        Dim ivText As String = _primaryIv
+        If useAlternate Then
+            ivText = _alternateIv
+        End If
 
-            Dim keyBytes As Byte() = key
-            Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
-            For ivIndex As Integer = 0 To ivText.Length - 1
-                ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
-            Next
+        Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
+        For ivIndex As Integer = 0 To ivText.Length - 1
+            ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
+        Next
 
-            Dim cipher As New RijndaelManaged()
-            cipher.Mode = CipherMode.CBC
-            Dim transform As ICryptoTransform = cipher.CreateDecryptor(keyBytes, ivBytes)
-            Dim output As New MemoryStream()
-            Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
-            Dim encrypted As Byte() = source.ToArray()
-            writer.Write(encrypted, 0, encrypted.Length)
-            'flush
-            writer.FlushFinalBlock()
-            Dim result As Byte() = output.ToArray()
-            output.Close()
-            writer.Close()
-            Return result
-        Catch
-            Throw
-        End Try
+        Dim cipher As New RijndaelManaged()
+        cipher.Mode = CipherMode.CBC
+        Dim transform As ICryptoTransform = cipher.CreateDecryptor(key, ivBytes)
+        Dim output As New MemoryStream()
+        Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
+        Dim encrypted As Byte() = source.ToArray()
+        writer.Write(encrypted, 0, encrypted.Length)
+        'flush
+        writer.FlushFinalBlock()
+        Dim result As Byte() = output.ToArray()
+        output.Close()
+        writer.Close()
+        Return result
     End Function
 
     Public Function EncryptWithKey(data As Byte(), key As Byte()) As Byte()
-        Try
-            Dim ivText As String = _primaryIv
-            Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
-            For ivIndex As Integer = 0 To ivText.Length - 1
-                ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
-            Next
+        Dim ivText As String = _primaryIv
+        Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
+        For ivIndex As Integer = 0 To ivText.Length - 1
+            ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
+        Next
 
-            Dim cipher As New RijndaelManaged()
-            cipher.Mode = CipherMode.CBC
-            Dim transform As ICryptoTransform = cipher.CreateEncryptor(key, ivBytes)
-            'create output stream
-            Dim output As New MemoryStream()
-            Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
-            Dim plain As Byte() = data
-            'write the array into the stream
-            writer.Write(plain, 0, plain.Length)
-            'flush
-            writer.FlushFinalBlock()
-            Dim result As Byte() = output.ToArray()
-            output.Close()
-            writer.Close()
-            Return result
-        Catch
-            Throw
-        End Try
+        Dim cipher As New RijndaelManaged()
+        cipher.Mode = CipherMode.CBC
+        Dim transform As ICryptoTransform = cipher.CreateEncryptor(key, ivBytes)
+        'create output stream
+        Dim output As New MemoryStream()
+        Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
+        'write the array into the stream
+        writer.Write(data, 0, data.Length)
+        'flush
+        writer.FlushFinalBlock()
+        Dim result As Byte() = output.ToArray()
+        output.Close()
+        writer.Close()
+        Return result
     End Function
 
     Public Function DecryptStreamWithKey(source As MemoryStream, key As Byte()) As Byte()
-        Try
-            Dim ivText As String = _primaryIv
-            Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
-            For ivIndex As Integer = 0 To ivText.Length - 1
-                ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
-            Next
+        Dim ivText As String = _primaryIv
+        Dim ivBytes As Byte() = New Byte(ivText.Length - 1) {}
+        For ivIndex As Integer = 0 To ivText.Length - 1
+            ivBytes(ivIndex) = Convert.ToByte(ivText(ivIndex))
+        Next
 
-            Dim cipher As New RijndaelManaged()
-            cipher.Mode = CipherMode.CBC
-            Dim transform As ICryptoTransform = cipher.CreateDecryptor(key, ivBytes)
-            'create output stream
-            Dim output As New MemoryStream()
-            Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
-            Dim encrypted As Byte() = source.ToArray()
-            'write the array into the stream
-            writer.Write(encrypted, 0, encrypted.Length)
-            'flush
-            writer.FlushFinalBlock()
-            Dim result As Byte() = output.ToArray()
-            output.Close()
-            writer.Close()
-            Return result
-        Catch
-            Throw
-        End Try
+        Dim cipher As New RijndaelManaged()
+        cipher.Mode = CipherMode.CBC
+        Dim transform As ICryptoTransform = cipher.CreateDecryptor(key, ivBytes)
+        'create output stream
+        Dim output As New MemoryStream()
+        Dim writer As New CryptoStream(output, transform, CryptoStreamMode.Write)
+        Dim encrypted As Byte() = source.ToArray()
+        'write the array into the stream
+        writer.Write(encrypted, 0, encrypted.Length)
+        'flush
+        writer.FlushFinalBlock()
+        Dim result As Byte() = output.ToArray()
+        output.Close()
+        writer.Close()
+        Return result
     End Function
 
     Public Function DecryptToStream(source As MemoryStream, useAlternate As Boolean) As MemoryStream

@@ -22,8 +22,6 @@ Namespace Configuration
 
             ' This static constructor calculates a lookup table. 
             Shared Sub New()
-                ' This is the officially defined CRC-32 polynomial.
-                Dim dwPolynomial As UInt32 = Polynomial
                 ' Iterate index from 0 to 255 and
                 ' populate the table with crc equivalents of all possible 
                 ' sequences of 8 bit bytes starting from 0 
@@ -31,14 +29,14 @@ Namespace Configuration
                 ' This is the reflected, least-significant-bit-first form of the table. For
                 ' example, entry 128 shifts seven times without an XOR to reach 1, then the eighth
                 ' step yields the polynomial itself, &HEDB88320.
-                While i < 256
+                While i < TableSize
                     Dim crc As UInt32 = CUInt(i)
                     Dim j As Int32 = 8
                     While j > 0
                         ' check if the least significant bit (LSB) is set
                         If (crc And 1UI) = 1UI Then
                             ' if yes, right shift by 1 adding the crc polynomial to it
-                            crc = (crc >> 1) Xor dwPolynomial
+                            crc = (crc >> 1) Xor Polynomial
                         Else
                             ' if no, only do a 1 bit right shift
                             crc >>= 1
