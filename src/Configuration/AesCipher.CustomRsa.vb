@@ -201,7 +201,7 @@ Partial Friend NotInheritable Class AesCipher
 #End Region
 
 
-#Region "Fuckit"
+#Region "signing (PKCS #1 v1.5)"
         ' parse the string to translate it into HashKind type.
         ' -----------------------------------------------------------
         Public Function GetHashKind(ByVal oid As String) As HashKind

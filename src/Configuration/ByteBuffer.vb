@@ -32,45 +32,40 @@ Namespace Configuration
             End Sub
 
             Friend Sub LoadFromFile(ByVal path As String)
-                Try
-                    Dim stream As Stream = New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read)
-                    Dim binaryReader As BinaryReader = New BinaryReader(stream)
-                    Dim flag As Boolean = False
-                    ' A file of exactly 32 bytes is read as raw key bytes in the legacy format.
-                    ' Any other length is parsed as a text line below.
-                    If binaryReader.BaseStream.Length = 32L Then
-                        Me.SetKeyBytes(New Byte(binaryReader.BaseStream.Length - 1) {})
-                        Me.SetKeyBytes(binaryReader.ReadBytes(CInt(binaryReader.BaseStream.Length)))
-                        flag = True
-                        Me._usesLegacyFormat = True
-                    End If
-                    ' The binary reader is closed first so the same path can be reopened as text.
-                    binaryReader.Close()
-                    stream.Close()
-                    If flag = False Then
-                        Using streamReader As StreamReader = New StreamReader(path)
-                            Dim text As String = streamReader.ReadLine()
-                            ' Part 0 is base64 key bytes and part 1 is RSA XML. Both are read before
-                            ' any field changes, so a line without "|", or with bad base64 or XML,
-                            ' throws to the caller and leaves the buffer as it was.
-                            Dim array As String() = text.Split("|"c)
-                            Dim keyBytes As Byte() = Convert.FromBase64String(array(0))
-                            Dim rsaProvider As New CustomRsa()
-                            rsaProvider.FromXmlString(array(1))
-                            Me._usesLegacyFormat = False
-                            Me._keyBytes = keyBytes
-                            Me._keyXml = array(1)
-                            Me._rsaProvider = rsaProvider
-                            ' Stored XML whose length differs from the public-only export is
-                            ' replaced by the full export including private parameters.
-                            If Me._keyXml.Length <> Me.GetRsaProvider().ToXmlString(False).Length Then
-                                Me._keyXml = Me.GetRsaProvider().ToXmlString(True)
-                            End If
-                        End Using
-                    End If
-                Catch
-                    Throw
-                End Try
+                Dim stream As Stream = New FileStream(path, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Dim binaryReader As BinaryReader = New BinaryReader(stream)
+                Dim readRawKey As Boolean = False
+                ' A file of exactly 32 bytes is read as raw key bytes in the legacy format.
+                ' Any other length is parsed as a text line below.
+                If binaryReader.BaseStream.Length = 32L Then
+                    Me.SetKeyBytes(binaryReader.ReadBytes(CInt(binaryReader.BaseStream.Length)))
+                    readRawKey = True
+                    Me._usesLegacyFormat = True
+                End If
+                ' The binary reader is closed first so the same path can be reopened as text.
+                binaryReader.Close()
+                stream.Close()
+                If readRawKey = False Then
+                    Using streamReader As StreamReader = New StreamReader(path)
+                        Dim text As String = streamReader.ReadLine()
+                        ' Part 0 is base64 key bytes and part 1 is RSA XML. Both are read before
+                        ' any field changes, so a line without "|", or with bad base64 or XML,
+                        ' throws to the caller and leaves the buffer as it was.
+                        Dim array As String() = text.Split("|"c)
+                        Dim keyBytes As Byte() = Convert.FromBase64String(array(0))
+                        Dim rsaProvider As New CustomRsa()
+                        rsaProvider.FromXmlString(array(1))
+                        Me._usesLegacyFormat = False
+                        Me._keyBytes = keyBytes
+                        Me._keyXml = array(1)
+                        Me._rsaProvider = rsaProvider
+                        ' Stored XML whose length differs from the public-only export is
+                        ' replaced by the full export including private parameters.
+                        If Me._keyXml.Length <> Me.GetRsaProvider().ToXmlString(False).Length Then
+                            Me._keyXml = Me.GetRsaProvider().ToXmlString(True)
+                        End If
+                    End Using
+                End If
             End Sub
 
             ''' <summary>
@@ -105,8 +100,7 @@ Namespace Configuration
                             Me._usesLegacyFormat = True
                         Else
                             Me._usesLegacyFormat = False
-                            Dim text As String = keyText
-                            Dim array As String() = text.Split("|"c)
+                            Dim array As String() = keyText.Split("|"c)
                             Me._keyBytes = Convert.FromBase64String(array(0))
                             ' Serialize's fallback gives the key bytes alone, with no "|" and no RSA
                             ' XML, so the RSA part is then left as it was.
